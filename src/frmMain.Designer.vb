@@ -212,6 +212,7 @@ Partial Class frmMain
         '
         'frmMain
         '
+        Me.ClientSize = New System.Drawing.Size(240, 268)
         Me.Controls.Add(Me.lblDesc)
         Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.butRegLater)

@@ -144,6 +144,7 @@ Partial Class frmMoonPhase
         '
         'frmMoonPhase
         '
+        Me.ClientSize = New System.Drawing.Size(240, 268)
         Me.Controls.Add(Me.butYearNext)
         Me.Controls.Add(Me.butYearPrev)
         Me.Controls.Add(Me.butMonthNext)

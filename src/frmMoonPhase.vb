@@ -291,7 +291,7 @@ Public Class frmMoonPhase
                             If m_audtPrevPhases(m_iPrevPhaseCount - 1).dtDate < dtStart Then
                                 bEndPrevMonth = True
                             ElseIf m_audtPrevPhases(m_iPrevPhaseCount - 1).dtDate = dtStart Then
-                                If m_audtPrevPhases(m_iPrevPhaseCount - 1).iPhase = MoonPhases.FullMoon Then
+                                If m_audtPrevPhases(m_iPrevPhaseCount - 1).iPhase = clsEphemeris.NewFull.iFull Then
                                     ' A count of 3 with a full moon last means the previous
                                     ' month's third phase was full, so it is labelled a blue moon,
                                     ' as in the current month.
@@ -326,7 +326,7 @@ Public Class frmMoonPhase
                         ' entries must be in ascending date order or later ones are never matched.
                         If iCurrIndex < m_iCurrPhaseCount Then
                             If m_audtCurrPhases(iCurrIndex).dtDate = dtStart Then
-                                If m_audtCurrPhases(iCurrIndex).iPhase = MoonPhases.FullMoon Then
+                                If m_audtCurrPhases(iCurrIndex).iPhase = clsEphemeris.NewFull.iFull Then
                                     ' A full moon in the third slot (index 2) of the month's
                                     ' phases is labelled a blue moon.
                                     If iCurrIndex = 2 Then
@@ -363,7 +363,7 @@ Public Class frmMoonPhase
                             If m_audtNextPhases(0).dtDate < dtStart Then
                                 bEndNextMonth = True
                             ElseIf m_audtNextPhases(0).dtDate = dtStart Then
-                                If m_audtNextPhases(0).iPhase = MoonPhases.FullMoon Then
+                                If m_audtNextPhases(0).iPhase = clsEphemeris.NewFull.iFull Then
                                     'Full moon
                                     cPhase = "Full"
                                     clrBrush = New SolidBrush(Color.Black)
@@ -568,19 +568,19 @@ Public Class frmMoonPhase
 
     Private Sub mnuCalcs_RiseSet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCalcs_RiseSet.Click
 
-        GoToForm(COMMANDTYPE.eRISESET)
+        GoToForm(g_iFUNC_RISESET)
 
     End Sub
 
     Private Sub mnuCalc_About_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCalcs_About.Click
 
-        GoToForm(COMMANDTYPE.eABOUT)
+        GoToForm(g_iFORM_ABOUT)
 
     End Sub
 
     Private Sub mnuCalcs_Home_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCalcs_Home.Click
 
-        GoToForm(COMMANDTYPE.eHOME)
+        GoToForm(g_iFORM_MAIN)
 
     End Sub
 

@@ -529,6 +529,7 @@ Partial Class frmRiseSet
         '
         'frmRiseSet
         '
+        Me.ClientSize = New System.Drawing.Size(240, 268)
         Me.Controls.Add(Me.butCalc)
         Me.Controls.Add(Me.lblEnd)
         Me.Controls.Add(Me.lblStart)

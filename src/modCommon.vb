@@ -96,11 +96,12 @@ Module modCommon
 
         Select Case iNewForm
             Case g_iFUNC_RISESET    'User selected sun and moon rise set function
-                ' Forms are created once and then reused, so their state survives a switch.
-                If IsNothing(m_frmRiseSet) Then m_frmRiseSet = New frmRiseSet
+                ' Forms are created once and then reused, so their state survives a switch. A form
+                ' closed with its close box is disposed, so a new one takes its place.
+                If IsNothing(m_frmRiseSet) OrElse m_frmRiseSet.IsDisposed Then m_frmRiseSet = New frmRiseSet
                 m_frmRiseSet.Show()
             Case g_iFUNC_MOONPHASE  'User selected moon phase function
-                If IsNothing(m_frmMoonPhase) Then m_frmMoonPhase = New frmMoonPhase
+                If IsNothing(m_frmMoonPhase) OrElse m_frmMoonPhase.IsDisposed Then m_frmMoonPhase = New frmMoonPhase
                 m_frmMoonPhase.Show()
             Case g_iFORM_ABOUT  'User wishes to see about screen
                 If IsNothing(g_frmAbout) Then g_frmAbout = New frmAbout

@@ -16,7 +16,7 @@ Namespace DateTimePickerControl
             ''' <summary>
             ''' Shared by every picker and read whenever a picker rebuilds its bitmap.
             ''' </summary>
-            Public Shared DropArrowSize As Size
+            Public Shared DropArrowSize As Size = New Size(7, 4)
 
         End Class
 
