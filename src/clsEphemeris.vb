@@ -375,7 +375,7 @@ Public Class clsEphemeris
         dDateNum = 10000 * dYear + 100 * dMonth + dDay
         If dDateNum <= 15821004.1 Then
             '*** Julian calendar
-            dB = -2 * Fix((dYear + 4716) / 4) - 1179
+            dB = -2 + Fix((dYear + 4716) / 4) - 1179
         Else
             '*** Gregorian calendar
             dB = Fix(dYear / 400) - Fix(dYear / 100) + Fix(dYear / 4)

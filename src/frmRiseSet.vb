@@ -352,10 +352,10 @@ Public Class frmRiseSet
 
             Dim bPrevRiseLater As Boolean
             u = ephem.GetRiseSet(clsEphemeris.ReturnType.MoonRiseSet, dLat, dLon, ctlDatePicker.Value)
-            ' The moon uses sentinel times: -3 means down all day and -2 means up all day. All
-            ' three status branches test dPrevRise only. Slot 1 shows whichever of the
-            ' previous day's rise or set came later, and a -1 on either side picks the other
-            ' one.
+            ' The moon uses sentinel times: -3 means down all day and -2 means up all day. Each
+            ' status branch tests its own day: dPrevRise for slot 1, dDateRise for slots 2 and
+            ' 3, dNextRise for slot 4. Slot 1 shows whichever of the previous day's rise or set
+            ' came later, and a -1 on either side picks the other one.
             If u.dPrevRise = -3 Then
                 lblMoonCaption1.Text = ""
                 lblMoonRiseSet1.Text = "Down"
@@ -386,12 +386,12 @@ Public Class frmRiseSet
 
             ' Slots 2 and 3 show today's events in the order that follows slot 1. After a
             ' previous-day rise, today starts with a set.
-            If u.dPrevRise = -3 Then
+            If u.dDateRise = -3 Then
                 lblMoonCaption2.Text = ""
                 lblMoonRiseSet2.Text = "Down"
                 lblMoonCaption3.Text = ""
                 lblMoonRiseSet3.Text = "Down"
-            ElseIf u.dPrevRise = -2 Then
+            ElseIf u.dDateRise = -2 Then
                 lblMoonCaption2.Text = ""
                 lblMoonRiseSet2.Text = "Up"
                 lblMoonCaption3.Text = ""
@@ -413,10 +413,10 @@ Public Class frmRiseSet
             End If
 
             Dim bNextRiseLater As Boolean
-            If u.dPrevRise = -3 Then
+            If u.dNextRise = -3 Then
                 lblMoonCaption4.Text = ""
                 lblMoonRiseSet4.Text = "Down"
-            ElseIf u.dPrevRise = -2 Then
+            ElseIf u.dNextRise = -2 Then
                 lblMoonCaption4.Text = ""
                 lblMoonRiseSet4.Text = "Up"
             Else

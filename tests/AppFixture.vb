@@ -97,6 +97,23 @@ Public Module Ui
     End Sub
 
     ''' <summary>
+    ''' Starts the program as frmMain.Main does and answers its trial question.
+    ''' </summary>
+    Public Function StartMain(ByVal iAnswer As DialogResult, Optional ByRef lstSeen As List(Of String) = Nothing) As frmMain
+        lstSeen = Answer(iAnswer)
+        Dim frm As New frmMain
+        frm.Show()
+        Return frm
+    End Function
+
+    ''' <summary>
+    ''' The open window of the given type, as a Display menu item left it.
+    ''' </summary>
+    Public Function OpenForm(Of T As Form)() As T
+        Return Application.OpenForms.OfType(Of T).Single
+    End Function
+
+    ''' <summary>
     ''' Closes every window of the program, as its user would before the next test.
     ''' </summary>
     Public Sub CloseAll()
