@@ -39,7 +39,6 @@ Public Class RuleTests
                    frm.butCalc.PerformClick()
                    Assert.Equal({"Down", "1102", "1942", "0938+"}, {frm.lblMoonRiseSet1.Text, frm.lblMoonRiseSet2.Text, frm.lblMoonRiseSet3.Text, frm.lblMoonRiseSet4.Text})
                    Assert.Equal({"", "Rise", "Set", "Rise"}, {frm.lblMoonCaption1.Text, frm.lblMoonCaption2.Text, frm.lblMoonCaption3.Text, frm.lblMoonCaption4.Text})
-                   Ui.CloseAll()
                End Sub)
     End Sub
 
