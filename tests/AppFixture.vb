@@ -115,6 +115,36 @@ Public Module Ui
     End Function
 
     ''' <summary>
+    ''' Opens Rise/Set through the main screen and enters a place, for GMT.
+    ''' </summary>
+    Public Function OpenRiseSet(ByVal cLatDeg As String, ByVal cLatMin As String, ByVal cLonEW As String, ByVal cLonDeg As String, ByVal cLonMin As String) As frmRiseSet
+        StartMain(DialogResult.No).mnuCalcs_RiseSet.PerformClick()
+        Dim frm As frmRiseSet = OpenForm(Of frmRiseSet)()
+        frm.cboLatNS.SelectedIndex = 0
+        frm.txtLatDeg.Text = cLatDeg
+        frm.txtLatMin.Text = cLatMin
+        frm.cboLonEW.SelectedIndex = frm.cboLonEW.Items.IndexOf(cLonEW)
+        frm.txtLonDeg.Text = cLonDeg
+        frm.txtLonMin.Text = cLonMin
+        frm.chkGMT.Checked = True
+        Return frm
+    End Function
+
+    ''' <summary>
+    ''' Runs the action with a trial file of its own, in a scratch folder of that name.
+    ''' </summary>
+    Public Sub InOwnFolder(ByVal cName As String, ByVal oAction As Action)
+        Dim cOwn As String = IO.Path.Combine(AppFixture.g_cScratch, cName)
+        IO.Directory.CreateDirectory(cOwn)
+        Environment.CurrentDirectory = cOwn
+        Try
+            oAction()
+        Finally
+            Environment.CurrentDirectory = AppFixture.g_cWork
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The open window of the given type, once the window manager has activated it.
     ''' </summary>
     Public Function OpenForm(Of T As Form)() As T
@@ -140,6 +170,17 @@ Public Module Ui
             Thread.Sleep(10)
         Loop While Now < dtEnd
     End Sub
+
+    ''' <summary>
+    ''' What the form's Paint handler draws, on a blank bitmap of the form's size.
+    ''' </summary>
+    Public Function Paint(ByVal frm As Form) As Bitmap
+        Dim bmp As New Bitmap(frm.Width, frm.Height)
+        Using g As Graphics = Graphics.FromImage(bmp)
+            GetType(Control).GetMethod("OnPaint", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {New PaintEventArgs(g, New Rectangle(Point.Empty, bmp.Size))})
+        End Using
+        Return bmp
+    End Function
 
     ''' <summary>
     ''' Real X input: a click at a point of a control, or a key.

@@ -30,22 +30,17 @@ Public Class JobTests
     <Fact>
     Public Sub StartAfterTheTrialShowsOnlyTheProductKey()
         ' An 8-day-old trial start, in a folder of its own.
-        Dim cExpired As String = IO.Path.Combine(AppFixture.g_cScratch, "expired")
-        IO.Directory.CreateDirectory(cExpired)
-        Environment.CurrentDirectory = cExpired
-        Try
-            SetID(Date.Today.AddDays(-8))
-            Ui.Run(Sub()
-                       Dim lstSeen As List(Of String) = Nothing
-                       Dim frm As frmMain = Ui.StartMain(DialogResult.OK, lstSeen)
-                       Assert.Contains("Your trial period has now expired", lstSeen.Single)
-                       Assert.True(frm.txtProdKey.Visible)
-                       Assert.False(frm.butRegLater.Visible)
-                       Assert.False(frm.mnuCalcs.Enabled)
-                   End Sub)
-        Finally
-            Environment.CurrentDirectory = AppFixture.g_cWork
-        End Try
+        Ui.InOwnFolder("expired", Sub()
+                                      SetID(Date.Today.AddDays(-8))
+                                      Ui.Run(Sub()
+                                                 Dim lstSeen As List(Of String) = Nothing
+                                                 Dim frm As frmMain = Ui.StartMain(DialogResult.OK, lstSeen)
+                                                 Assert.Contains("Your trial period has now expired", lstSeen.Single)
+                                                 Assert.True(frm.txtProdKey.Visible)
+                                                 Assert.False(frm.butRegLater.Visible)
+                                                 Assert.False(frm.mnuCalcs.Enabled)
+                                             End Sub)
+                                  End Sub)
     End Sub
 
     <Fact>
@@ -97,17 +92,9 @@ Public Class JobTests
     <Fact>
     Public Sub RiseSetComputesAndKeepsThePlace()
         Ui.Run(Sub()
-                   Dim frmHome As frmMain = Ui.StartMain(DialogResult.No)
-                   frmHome.mnuCalcs_RiseSet.PerformClick()
-                   Dim frm As frmRiseSet = Ui.OpenForm(Of frmRiseSet)()
                    ' 51° 30' N, 0° 7' W, 21 Jun 2024, GMT.
-                   frm.cboLatNS.SelectedIndex = 0
-                   frm.txtLatDeg.Text = "51"
-                   frm.txtLatMin.Text = "30"
-                   frm.cboLonEW.SelectedIndex = 0
-                   frm.txtLonDeg.Text = "0"
-                   frm.txtLonMin.Text = "7"
-                   frm.chkGMT.Checked = True
+                   Dim frm As frmRiseSet = Ui.OpenRiseSet("51", "30", "W", "0", "7")
+                   Dim frmHome As frmMain = Application.OpenForms.OfType(Of frmMain).Single
                    frm.Controls.OfType(Of DatePicker).Single.Value = #6/21/2024#
                    frm.butCalc.PerformClick()
                    Assert.Equal({"0343", "1202", "2021"}, {frm.lblSunRise.Text, frm.lblSunTransit.Text, frm.lblSunSet.Text})
@@ -159,6 +146,117 @@ Public Class JobTests
                    frm.butNext.PerformClick()
                    Assert.Equal(#6/25/2024#, ctlPicker.Value)
                End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' The colour of the frame that marks a calendar day (row and column from the top left).
+    ''' </summary>
+    Private Function MarkColour(ByVal frm As frmMoonPhase, ByVal iRow As Integer, ByVal iCol As Integer) As Color
+        Dim iLeft As Integer = CInt((frm.Width - (33 * 7 + 1)) / 2)
+        Return Ui.Paint(frm).GetPixel(iLeft + iCol * 33, 51 + 15 + iRow * 33 + 16)
+    End Function
+
+    <Fact>
+    Public Sub MoonPhaseMarksTheMonthAndMoves()
+        Ui.Run(Sub()
+                   Ui.StartMain(DialogResult.No).mnuCalcs_MoonPhase.PerformClick()
+                   Dim frm As frmMoonPhase = Ui.OpenForm(Of frmMoonPhase)()
+                   Dim dtToday As Date = Date.Today
+                   Dim iToday As Integer = New Date(dtToday.Year, dtToday.Month, 1).DayOfWeek + dtToday.Day - 1
+                   Assert.Equal(Color.Tomato.ToArgb, MarkColour(frm, iToday \ 7, iToday Mod 7).ToArgb)
+
+                   ' August 2023: full on the 1st, new on the 16th, and a blue moon on the 31st.
+                   frm.cboMonth.SelectedIndex = 7
+                   frm.txtYear.Text = "2023"
+                   frm.mnuRefresh.PerformClick()
+                   Assert.Equal(Color.Yellow.ToArgb, MarkColour(frm, 0, 2).ToArgb)
+                   Assert.Equal(Color.LightGreen.ToArgb, MarkColour(frm, 2, 3).ToArgb)
+                   Assert.Equal(Color.DeepSkyBlue.ToArgb, MarkColour(frm, 4, 4).ToArgb)
+
+                   frm.cboMonth.SelectedIndex = 11
+                   frm.butMonthNext.PerformClick()
+                   Assert.Equal({"Jan", "2024"}, {frm.cboMonth.Text, frm.txtYear.Text})
+                   frm.butMonthPrev.PerformClick()
+                   Assert.Equal({"Dec", "2023"}, {frm.cboMonth.Text, frm.txtYear.Text})
+                   frm.butYearNext.PerformClick()
+                   Assert.Equal("2024", frm.txtYear.Text)
+                   ' December 2024: new moon on Sunday the 1st.
+                   Assert.Equal(Color.LightGreen.ToArgb, MarkColour(frm, 0, 0).ToArgb)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AboutShowsTheVersionAndSerialNumber()
+        Ui.Run(Sub()
+                   Dim frmHome As frmMain = Ui.StartMain(DialogResult.No)
+                   frmHome.mnuCalcs_About.PerformClick()
+                   Dim frm As frmAbout = Ui.OpenForm(Of frmAbout)()
+                   Assert.StartsWith("Version 1.0.", frm.lblVersion.Text)
+                   Assert.Equal("Serial Num: (Not registered)", frm.lblSerialNum.Text)
+                   frm.Close()
+
+                   Dim oKey As RegistryKey = Registry.CurrentUser.OpenSubKey(m_cREGKEY, True)
+                   oKey.SetValue("PRK", "111111-111111-111111-111111")
+                   Try
+                       frmHome.mnuCalcs_About.PerformClick()
+                       Assert.Matches("^Serial Num: 1522-\d{5}-\d{3}-\d{8}$", Ui.OpenForm(Of frmAbout)().lblSerialNum.Text)
+                   Finally
+                       oKey.DeleteValue("PRK")
+                   End Try
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub HomeHidesTheScreensAndKeepsThem()
+        Ui.Run(Sub()
+                   Dim frmHome As frmMain = Ui.StartMain(DialogResult.No)
+                   frmHome.mnuCalcs_RiseSet.PerformClick()
+                   Dim frmRise As frmRiseSet = Ui.OpenForm(Of frmRiseSet)()
+                   frmRise.txtLatDeg.Text = "12"
+                   frmRise.mnuCalcs_MoonPhase.PerformClick()
+                   Dim frmPhase As frmMoonPhase = Ui.OpenForm(Of frmMoonPhase)()
+                   frmPhase.cboMonth.SelectedIndex = 0
+                   frmPhase.mnuCalcs_Home.PerformClick()
+                   Assert.False(frmRise.Visible)
+                   Assert.False(frmPhase.Visible)
+
+                   frmHome.mnuCalcs_RiseSet.PerformClick()
+                   Assert.Same(frmRise, Ui.OpenForm(Of frmRiseSet)())
+                   Assert.True(frmRise.Visible)
+                   Assert.Equal("12", frmRise.txtLatDeg.Text)
+                   frmHome.mnuCalcs_MoonPhase.PerformClick()
+                   Assert.Same(frmPhase, Ui.OpenForm(Of frmMoonPhase)())
+                   Assert.Equal("Jan", frmPhase.cboMonth.Text)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub F1OpensEachScreensHelp()
+        Dim cViewer As String = IO.Path.Combine(AppFixture.g_cScratch, "viewer.sh")
+        Dim cShown As String = IO.Path.Combine(AppFixture.g_cScratch, "shown.txt")
+        IO.File.WriteAllText(cViewer, "#!/bin/sh" & vbLf & "echo ""$1"" >> " & cShown & vbLf)
+        Process.Start("chmod", "+x " & cViewer).WaitForExit()
+        Environment.SetEnvironmentVariable("MONO_HELP_VIEWER", cViewer)
+        Dim lstShown As New List(Of String)
+        Dim PressF1 As Action = Sub()
+                                    Ui.XDoTool("key F1")
+                                    Dim dtEnd As Date = Now.AddSeconds(5)
+                                    Do Until (IO.File.Exists(cShown) AndAlso IO.File.ReadAllLines(cShown).Length > lstShown.Count) OrElse Now > dtEnd
+                                        Ui.Pump(50)
+                                    Loop
+                                    If IO.File.Exists(cShown) Then lstShown = IO.File.ReadAllLines(cShown).ToList
+                                End Sub
+        Ui.Run(Sub()
+                   Dim frmHome As frmMain = Ui.StartMain(DialogResult.No)
+                   PressF1()
+                   frmHome.mnuCalcs_RiseSet.PerformClick()
+                   Ui.OpenForm(Of frmRiseSet)()
+                   PressF1()
+                   frmHome.mnuCalcs_MoonPhase.PerformClick()
+                   Ui.OpenForm(Of frmMoonPhase)()
+                   PressF1()
+               End Sub)
+        Assert.Equal({"/Windows/SolLunaPPCHelp.htm#Main_Contents", "/Windows/SolLunaPPCHelp.htm#SunMoonRiseSet", "/Windows/SolLunaPPCHelp.htm#MoonPhase"}, lstShown)
     End Sub
 
 End Class
