@@ -2,8 +2,6 @@
 ' request (F1 in any of its windows), SetHelp keeps the current target, and on F1 the target is
 ' shown through System.Windows.Forms.Help.ShowHelp (under Mono, in the program that
 ' MONO_HELP_VIEWER names). Exit removes the hook.
-Imports System.Windows.Forms
-
 Public NotInheritable Class HelpEx
     Implements IMessageFilter
 

@@ -1,5 +1,3 @@
-Imports System.Threading
-
 ''' <summary>
 ''' Every test runs in one collection, one at a time, on a fresh install: a scratch HOME for the
 ''' registry (tests.runsettings) and a scratch working folder that takes the trial file. A window

@@ -1,6 +1,3 @@
-Imports SolLuna.DateTimePickerControl
-Imports Microsoft.Win32
-
 ''' <summary>
 ''' One test a job, through the program's own start, menus, buttons and handlers.
 ''' </summary>

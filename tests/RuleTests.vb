@@ -1,5 +1,3 @@
-Imports SolLuna.DateTimePickerControl
-
 ''' <summary>
 ''' The rules and error paths that the jobs rest on, grouped by part.
 ''' </summary>
