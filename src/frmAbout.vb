@@ -108,6 +108,9 @@ Public Class frmAbout
 
         'Display the image
         e.Graphics.DrawImage(bmpImage, rc, 0, 0, bmpImage.Width, bmpImage.Height, GraphicsUnit.Pixel, ImageAttributes)
+        bmpImage.Dispose()
+        ImageAttributes.Dispose()
+        pPen.Dispose()
 
     End Sub
 

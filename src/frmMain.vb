@@ -225,7 +225,7 @@ Public Class frmMain
 
         'Save color selection
         g_iColourSelectionIndex = iColourIndex
-        Dim RegCol As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Obvomex\SolLuna", True)
+        Dim RegCol As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\Obvomex\SolLuna")
         RegCol.SetValue("Colours", g_iColourSelectionIndex.ToString())
         RegCol.Close()
 
@@ -266,6 +266,8 @@ Public Class frmMain
             ' and the top of lblCopyright. Here iTop is 27+18=45 and iHeight is 222-45=177.
             Dim rBitmap As New Rectangle(CInt((Me.Width - RePic.Width) / 2), CInt(iTop + ((iHeight - RePic.Height) / 2)), RePic.Width, RePic.Height)
             e.Graphics.DrawImage(RePic, rBitmap, 0, 0, RePic.Width, RePic.Height, GraphicsUnit.Pixel, iaAttr)
+            RePic.Dispose()
+            iaAttr.Dispose()
         End If
 
         ' The frame around the product key box is drawn only for the non-default colour schemes.
@@ -277,6 +279,7 @@ Public Class frmMain
                 End If
             End With
         End If
+        p.Dispose()
     End Sub
 
 #End Region

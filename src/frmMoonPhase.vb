@@ -24,6 +24,10 @@ Public Class frmMoonPhase
     Private m_iPrevPhaseCount As Integer
     Private m_iCurrPhaseCount As Integer
     Private m_iNextPhaseCount As Integer
+    ''' <summary>
+    ''' The 1st of the month whose phases ShowPhases gathered. Paint draws this month.
+    ''' </summary>
+    Private m_dtShown As Date
 
     Public Sub New()
         MyBase.New()
@@ -133,15 +137,14 @@ Public Class frmMoonPhase
             iTop = iTop + 15
             Const MOONHEIGHT As Integer = 33
             Dim iBottom As Integer = iTop + (6 * BOXWIDTH)
-            ' The date is built from text such as "1-Jan-2024", so parsing depends on the month
-            ' abbreviation and the year text.
-            Dim dtStart As Date = CDate("1-" & cboMonth.Text & "-" & txtYear.Text)
+            ' The grid is the month that the phases were gathered for, not a year typed since.
+            Dim dtStart As Date = m_dtShown
             ' DayOfWeek counts Sunday as 0, so stepping back that many days reaches the Sunday
             ' before the 1st. For example, a Wednesday 1st (3) starts the grid 3 days earlier.
             If dtStart.DayOfWeek <> DayOfWeek.Sunday Then
                 dtStart = dtStart.AddDays(-dtStart.DayOfWeek)
             End If
-            Dim dtMin As Date = CDate("01-" & cboMonth.Text & "-" & txtYear.Text)
+            Dim dtMin As Date = m_dtShown
             Dim dtMax As Date = dtMin.AddMonths(1)
             ' This is the last day of the month. For example, 1 Mar 2024 minus one day gives 29
             ' Feb 2024.
@@ -241,8 +244,9 @@ Public Class frmMoonPhase
                     End Select
                     ' The image is read from the embedded resource named g_cApp_Name & "." &
                     ' cImage, so every name above must exist as a resource.
-                    Dim bitImage As New Bitmap(Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(g_cApp_Name & "." & cImage))
-                    g.DrawImage(bitImage, iXPos, iYPos)
+                    Using oStream As IO.Stream = Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(g_cApp_Name & "." & cImage), bitImage As New Bitmap(oStream)
+                        g.DrawImage(bitImage, iXPos, iYPos)
+                    End Using
                     ' The font and brush are rebuilt only when a cell enters a different month
                     ' region than the previous one. Days outside the chosen month use the button
                     ' colour, and days inside it use white.
@@ -510,8 +514,10 @@ Public Class frmMoonPhase
     Private Sub txtYear_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtYear.TextChanged
 
         ' While this flag is set, Paint skips the calendar and the navigation buttons refuse to
-        ' move.
-        m_bYearError = Not IsNumeric(txtYear.Text)
+        ' move. Only whole positive years below 9999 pass, since the month after December 9999 is
+        ' beyond the last Date.
+        Dim iYear As Integer
+        m_bYearError = Not (Integer.TryParse(txtYear.Text, Globalization.NumberStyles.None, Nothing, iYear) AndAlso iYear > 0 AndAlso iYear < 9999)
 
     End Sub
 
@@ -635,6 +641,7 @@ Public Class frmMoonPhase
             If (m_bSuppress = False) Then
                 Dim oEphemeris As New clsEphemeris
                 Dim dtCurr As Date = CDate("1-" & cboMonth.Text & "-" & txtYear.Text)
+                m_dtShown = dtCurr
                 ' The current, previous and next months' new and full moons are gathered so Paint
                 ' can mark the spill-over days at both ends of the grid.
                 m_iCurrPhaseCount = oEphemeris.GetNewFullMoon(dtCurr, m_audtCurrPhases)

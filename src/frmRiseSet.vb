@@ -53,7 +53,7 @@ Public Class frmRiseSet
 
         Me.Text = "Sol-Luna"
 
-        Dim registryKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Obvomex\SolLuna", False)
+        Dim registryKey As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\Obvomex\SolLuna")
 
         ' Lat is stored as signed decimal degrees. For example, -33.5 loads as S, 33, 30.
         strTmp = registryKey.GetValue("Lat", "0")
@@ -160,7 +160,7 @@ Public Class frmRiseSet
         If cboLatNS.Text = "S" Then dLatValue = -dLatValue
         If cboLonEW.Text = "W" Then dLonValue = -dLonValue
 
-        Dim registryKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Obvomex\SolLuna", True)
+        Dim registryKey As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\Obvomex\SolLuna")
 
         With registryKey
             .SetValue("Lat", dLatValue.ToString)
@@ -185,6 +185,7 @@ Public Class frmRiseSet
             e.Graphics.DrawLine(penLine, .Left, .Top + .Height, .Left + .Width, .Top + .Height)
         End With
 
+        penLine.Dispose()
         penLine = New Pen(g_clrColourButton)
         ' These lines sit just above the "Sun:" (y 132) and "Moon:" (y 234) rows, splitting
         ' inputs, sun and moon sections.
@@ -202,6 +203,7 @@ Public Class frmRiseSet
                 End If
             Next
         End If
+        penLine.Dispose()
     End Sub
 
 #End Region

@@ -65,6 +65,12 @@ Public Class JobTests
         Ui.Run(Sub()
                    Dim frm As frmMain = Ui.StartMain(DialogResult.No)
                    Try
+                       ' A second user of the machine has the trial start but no settings key yet:
+                       ' Rise/Set opens and a colour is kept all the same.
+                       Registry.CurrentUser.DeleteSubKeyTree(m_cREGKEY)
+                       frm.mnuCalcs_RiseSet.PerformClick()
+                       Ui.OpenForm(Of frmRiseSet)()
+                       Registry.CurrentUser.DeleteSubKeyTree(m_cREGKEY)
                        frm.mnuSettings_Color_RB.PerformClick()
                        Assert.True(frm.mnuSettings_Color_RB.Checked)
                        Assert.False(frm.mnuSettings_Color_BW.Checked)
@@ -98,10 +104,12 @@ Public Class JobTests
                    Assert.Equal({"0255", "2109", "0141", "2224", "Bright", "Bright"}, {frm.lblStartCivil.Text, frm.lblEndCivil.Text, frm.lblStartNaut.Text, frm.lblEndNaut.Text, frm.lblStartAstro.Text, frm.lblEndAstro.Text})
                    Assert.Equal({"Rise", "1934-", "Set", "0224", "Rise", "2044", "Set", "0315+"}, {frm.lblMoonCaption1.Text, frm.lblMoonRiseSet1.Text, frm.lblMoonCaption2.Text, frm.lblMoonRiseSet2.Text, frm.lblMoonCaption3.Text, frm.lblMoonRiseSet3.Text, frm.lblMoonCaption4.Text, frm.lblMoonRiseSet4.Text})
 
-                   ' Leaving the screen saves the place, and a new screen loads it.
+                   ' Leaving the screen saves the place, even with no settings key yet, and a new
+                   ' screen loads it.
                    frm.chkGMT.Checked = False
                    frm.chkDST.Checked = True
                    frm.cboTimeZone.SelectedIndex = 16
+                   Registry.CurrentUser.DeleteSubKeyTree(m_cREGKEY)
                    frmHome.Activate()
                    Ui.WaitActive(frmHome)
                    frm.Close()
@@ -178,6 +186,9 @@ Public Class JobTests
                    frm.butYearNext.PerformClick()
                    Assert.Equal("2024", frm.txtYear.Text)
                    ' December 2024: new moon on Sunday the 1st.
+                   Assert.Equal(Color.LightGreen.ToArgb, MarkColour(frm, 0, 0).ToArgb)
+                   ' A year typed but not yet shown leaves the grid with the phases drawn on it.
+                   frm.txtYear.Text = "2025"
                    Assert.Equal(Color.LightGreen.ToArgb, MarkColour(frm, 0, 0).ToArgb)
                End Sub)
     End Sub

@@ -128,9 +128,13 @@ Public Class RuleTests
                    Ui.StartMain(DialogResult.No).mnuCalcs_MoonPhase.PerformClick()
                    Dim frm As frmMoonPhase = Ui.OpenForm(Of frmMoonPhase)()
                    Dim lstSeen As List(Of String) = Ui.Answer(DialogResult.OK)
-                   frm.txtYear.Text = "20x4"
-                   frm.mnuRefresh.PerformClick()
-                   Assert.Equal({"Year must be a positive numeric value."}, lstSeen)
+                   ' December 9999 has no month after it.
+                   frm.cboMonth.SelectedIndex = 11
+                   For Each cYear As String In {"20x4", "-5", "0.5", "9999"}
+                       frm.txtYear.Text = cYear
+                       frm.mnuRefresh.PerformClick()
+                   Next
+                   Assert.Equal(Enumerable.Repeat("Year must be a positive numeric value.", 4), lstSeen)
                    ' No calendar: not even the day headings are drawn.
                    Dim bmp As Bitmap = Ui.Paint(frm)
                    Assert.True(Enumerable.Range(0, bmp.Width).All(Function(x) bmp.GetPixel(x, 58).A = 0))

@@ -202,6 +202,8 @@ Namespace DateTimePickerControl
         ' The bitmap and arrow points depend on the size, so both are rebuilt together only when
         ' the size changes.
         If (m_bmp Is Nothing) OrElse (m_bmp.Width <> Width) OrElse (m_bmp.Height <> Height) Then
+            If Not m_graphics Is Nothing Then m_graphics.Dispose()
+            If Not m_bmp Is Nothing Then m_bmp.Dispose()
             m_bmp = New Bitmap(Width, Height)
             m_graphics = Graphics.FromImage(m_bmp)
 
@@ -231,6 +233,7 @@ Namespace DateTimePickerControl
         ' The frame and disabled brushes use fixed system colours and are made once. The text
         ' brush is remade when ForeColor changes.
         If (m_brushFore Is Nothing) OrElse Not m_brushFore.Color.Equals(ForeColor) Then
+            If Not m_brushFore Is Nothing Then m_brushFore.Dispose()
             m_brushFore = New SolidBrush(ForeColor)
         End If
 
