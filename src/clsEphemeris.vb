@@ -71,7 +71,7 @@ Public Class clsEphemeris
         Dim L As Double
         Dim MPrime As Double
         Dim M As Double
-        Dim Obliquity As Double
+        Dim EclipticLon As Double
         Dim OMEGA As Double
         Dim sino As Double
         Dim t2 As Double
@@ -118,13 +118,13 @@ Public Class clsEphemeris
         coeflunpar = coeflunpar + -25 * Math.Sin(-2 * M + OMEGA)
         coeflunpar = coeflunpar + 21 * Math.Sin(-M + OMEGA)
         ' Ecliptic longitude
-        Obliquity = twoPI * Me.GetFraction(L + coeflunlon / 1296000)
+        EclipticLon = twoPI * Me.GetFraction(L + coeflunlon / 1296000)
         ' Ecliptic latitude
         B = (18520 * Math.Sin(theta) + coeflunpar) / arc
         ' Convert to equatorial coordinates
         cosB = Math.Cos(B)
-        dX = cosB * Math.Cos(Obliquity)
-        dY = cosB * Math.Sin(Obliquity)
+        dX = cosB * Math.Cos(EclipticLon)
+        dY = cosB * Math.Sin(EclipticLon)
         dZ = Math.Sin(B)
         eqY = coso * dY - sino * dZ
         eqZ = sino * dY + coso * dZ
@@ -192,11 +192,11 @@ Public Class clsEphemeris
 
     ''' <summary>
     ''' dJDate is the modified Julian date at 0h and dHour is hours after it. The return value is
-    ''' the sine of the altitude, despite the local name sinDec.
+    ''' the sine of the altitude.
     ''' </summary>
     Private Function SinAlt(ByVal iObject As ObjectType, ByVal dJDate As Double, ByVal dHour As Double, ByVal dLat As Double, ByVal dLon As Double) As Double
 
-        Dim sinDec As Double
+        Dim sinAltitude As Double
         Dim cosDec As Double
         Dim sinlat As Double
         Dim coslat As Double
@@ -219,8 +219,8 @@ Public Class clsEphemeris
         RA = ar.ra
         ' Hour angle in degrees. It is not reduced to a range, since only its cosine is used.
         h = 15 * (Me.lmst(ut, dLon) - RA)
-        sinDec = sinlat * Math.Sin(Me.DegToRad(Dec)) + coslat * Math.Cos(Me.DegToRad(Dec)) * Math.Cos(Me.DegToRad(h))
-        Return sinDec    ' SinAlt
+        sinAltitude = sinlat * Math.Sin(Me.DegToRad(Dec)) + coslat * Math.Cos(Me.DegToRad(Dec)) * Math.Cos(Me.DegToRad(h))
+        Return sinAltitude    ' SinAlt
 
     End Function
 
@@ -398,7 +398,7 @@ Public Class clsEphemeris
         Dim sine As Double
         Dim L As Double
         Dim M As Double
-        Dim Obliquity As Double
+        Dim EclipticLon As Double
         Dim sinB As Double
         Dim cosB As Double
         Dim sinRA As Double
@@ -411,9 +411,9 @@ Public Class clsEphemeris
         M = twoPI * Me.GetFraction(0.993133 + 99.997361 * t)
         L = 6893 * Math.Sin(M) + 72 * Math.Sin(2 * M)
         '  ecliptic longitude
-        Obliquity = twoPI * Me.GetFraction(0.7859453 + M / twoPI + (6191.2 * t + L) / 1296000)
-        sine = Math.Sin(Obliquity)
-        cose = Math.Cos(Obliquity)
+        EclipticLon = twoPI * Me.GetFraction(0.7859453 + M / twoPI + (6191.2 * t + L) / 1296000)
+        sine = Math.Sin(EclipticLon)
+        cose = Math.Cos(EclipticLon)
         sinRA = coso * sine
         sinB = sino * sine
         cosB = Math.Sqrt(1 - sinB * sinB)
@@ -440,58 +440,58 @@ Public Class clsEphemeris
         ' Calculates the rise and setting times for the sun or moon
 
         Dim i As Double
-        Dim rise As Double
-        Dim before As Double
         Dim after As Double
-        Dim practice As Boolean 'Was the object above the horizon at the start
-        Dim found0 As Boolean  'Was there any rise
-        Dim found1 As Boolean      'Was there any set
+        Dim before As Double
+        Dim centre As Double
+        Dim above As Boolean 'Was the object above the horizon at the start
+        Dim foundRise As Boolean  'Was there any rise
+        Dim foundSet As Boolean      'Was there any set
         Dim z1 As Double        'z1 and z2 are the hours of rise and set
         Dim z2 As Double
         Dim ut As Double
-        Dim sinDec As Double
+        Dim sinThreshold As Double
         Dim d As Double
         Dim np As Double
         Dim Result As RiseSetTimes
-        Dim Object1 As ObjectType
+        Dim iObject As ObjectType
 
-        found0 = False
-        found1 = False
-        practice = False
+        foundRise = False
+        foundSet = False
+        above = False
         ' Modified Julian date of local midnight, minus one day so the first pass covers the
         ' previous day. For example, TimeZone 2 with DST moves 0h back by 3/24 of a day.
         ut = Me.CalcJulianDate(dtDate) - IIf(Not m_bReturnUTC, (m_dTimeZone + IIf(m_bDST, 1, 0)) / 24, 0) - 1
 
         ' Choose is 1-based and matches ReturnType 1..5. The values are the threshold altitudes in
         ' degrees: -50' for sunrise, -6, -12 and -18 for the twilights, and +8' for the moon.
-        sinDec = Math.Sin(Me.DegToRad(Choose(iReturnType, -50.0 / 60.0, -6, -12, -18, 8.0 / 60.0)))
-        Object1 = IIf(iReturnType = ReturnType.MoonRiseSet, ObjectType.Moon, ObjectType.Sun)
+        sinThreshold = Math.Sin(Me.DegToRad(Choose(iReturnType, -50.0 / 60.0, -6, -12, -18, 8.0 / 60.0)))
+        iObject = IIf(iReturnType = ReturnType.MoonRiseSet, ObjectType.Moon, ObjectType.Sun)
         For np = 0 To 2
             i = 1 'first try initial height above any rising
-            found0 = False
-            found1 = False
+            foundRise = False
+            foundSet = False
             ' Each window is centred on hour i and samples i-1, i and i+1, so a root x in [-1,1]
             ' is at hour i + x.
-            before = SinAlt(Object1, ut, i - 1, dLat, dLon) - sinDec
-            practice = IIf(before > 0, True, False)
+            before = SinAlt(iObject, ut, i - 1, dLat, dLon) - sinThreshold
+            above = before > 0
             Do
 
 
-                after = SinAlt(Object1, ut, i, dLat, dLon) - sinDec
-                rise = SinAlt(Object1, ut, i + 1, dLat, dLon) - sinDec
+                centre = SinAlt(iObject, ut, i, dLat, dLon) - sinThreshold
+                after = SinAlt(iObject, ut, i + 1, dLat, dLon) - sinThreshold
 
-                d = Quad(before, after, rise).nz
+                d = Quad(before, centre, after).nz
                 If d = 0 Then
                 ElseIf d = 1 Then 'Exact root found
                     ' A single crossing rises if the window starts below the threshold and sets
                     ' otherwise.
                     If before < 0 Then 'must be a rise
-                        z1 = i + Quad(before, after, rise).z1
-                        found0 = True
+                        z1 = i + Quad(before, centre, after).z1
+                        foundRise = True
 
                     Else 'must be a set
-                        z2 = i + Quad(before, after, rise).z1
-                        found1 = True
+                        z2 = i + Quad(before, centre, after).z1
+                        foundSet = True
                     End If
 
                 ElseIf d = 2 Then
@@ -499,16 +499,16 @@ Public Class clsEphemeris
                     ' With two crossings, an extremum below the threshold means the object falls
                     ' and then rises. In that case the earlier root is the set and the later one
                     ' is the rise.
-                    If Quad(before, after, rise).ye < 0 Then 'eastern event then  top, set
-                        z1 = i + Quad(before, after, rise).z2
-                        z2 = i + Quad(before, after, rise).z1
+                    If Quad(before, centre, after).ye < 0 Then 'eastern event then  top, set
+                        z1 = i + Quad(before, centre, after).z2
+                        z2 = i + Quad(before, centre, after).z1
 
                     Else 'western event then bottom,  rise
-                        z1 = i + Quad(before, after, rise).z1
-                        z2 = i + Quad(before, after, rise).z2
+                        z1 = i + Quad(before, centre, after).z1
+                        z2 = i + Quad(before, centre, after).z2
                     End If
-                    found0 = True
-                    found1 = True
+                    foundRise = True
+                    foundSet = True
                 End If
 
 
@@ -516,16 +516,16 @@ Public Class clsEphemeris
                 ' and share ends. Scanning stops after the window on hour 23, or once both kinds
                 ' of event are found. Until then, a later event of the same kind replaces an
                 ' earlier one.
-                before = rise
+                before = after
                 i += 2 ' jump to next interval
-            Loop Until (i > 24) Or (found0 And found1)
+            Loop Until (i > 24) Or (foundRise And foundSet)
 
 
-            If found0 Or found1 Then 'Was calculated so defined
-                If Not found0 Then z1 = -1
-                If Not found1 Then z2 = -1
+            If foundRise Or foundSet Then 'Was calculated so defined
+                If Not foundRise Then z1 = -1
+                If Not foundSet Then z2 = -1
             Else 'This day did not have any rise or set
-                If practice Then
+                If above Then
                     z1 = -2 ' above horizon
                     z2 = -2
                 Else
@@ -566,25 +566,25 @@ Public Class clsEphemeris
 
         dLon = dLon * -1
 
-        Dim dMonth1 As Double
+        Dim dCentury As Double
         Dim julianDate As Double
         Dim julianCenturies As Double
         Dim newTime As Double
-        Dim year1 As Double
-        Dim Day1 As Double
-        Dim Month As Double
-        year1 = dtDate.Year
-        Month = dtDate.Month
-        Day1 = dtDate.Day
-        If Month <= 2 Then
-            year1 = year1 - 1
-            Month = Month + 12
+        Dim dYear As Double
+        Dim dDay As Double
+        Dim dMonth As Double
+        dYear = dtDate.Year
+        dMonth = dtDate.Month
+        dDay = dtDate.Day
+        If dMonth <= 2 Then
+            dYear = dYear - 1
+            dMonth = dMonth + 12
         End If
-        dMonth1 = Fix(year1 / 100)
+        dCentury = Fix(dYear / 100)
         '*** Gregorian calendar correction
-        newTime = 2 - dMonth1 + Fix(dMonth1 / 4)
+        newTime = 2 - dCentury + Fix(dCentury / 4)
         '*** calc julian date
-        julianDate = Fix(365.25 * (year1 + 4716)) + Fix(30.6001 * (Month + 1)) + Day1 + newTime - 1524.5
+        julianDate = Fix(365.25 * (dYear + 4716)) + Fix(30.6001 * (dMonth + 1)) + dDay + newTime - 1524.5
         '*** calc celestial time
         julianCenturies = Me.CalcTimeJulianCent(julianDate)
         '*** calculate solar noon
@@ -610,7 +610,7 @@ Public Class clsEphemeris
     Public Function GetNewFullMoon(ByVal dtDate As DateTime, ByRef audtReturn() As Phase) As Integer
 
         ' Calculates dates of new and full moon
-        Dim Index1 As Integer
+        Dim iCount As Integer
         Dim k As Double
         Dim T As Double
         Dim T2 As Double
@@ -618,16 +618,16 @@ Public Class clsEphemeris
         Dim JD As Double
         Dim MPrime As Double
         Dim F As Double
-        Dim PlanetsX As Double
-        Dim PlanetsY As Double
+        Dim MeanFraction As Double
+        Dim Fraction As Double
         Dim BLat As Double
-        Dim AL As Double
-        Dim dtDate1 As Date
+        Dim SunAnomaly As Double
+        Dim dtEvent As Date
         Dim Found As Boolean
         Dim D As Double
         Dim Sun As Double
         Dim Moon As Double
-        Dim PlanetsC As Double
+        Dim MeanDays As Double
         Dim dStep As Double
 
         '-- Calculate the number of moons that have elapsed since 1900 (which is month 0),
@@ -638,16 +638,16 @@ Public Class clsEphemeris
         T2 = T * T
         T3 = T * T * T
         '-- The mean date of the New moon, whole days and fraction kept apart
-        PlanetsC = 2415020 + 29 * k
-        PlanetsX = (0.0001178 * T2) - (0.000000155 * T3)
-        PlanetsX = PlanetsX + 0.75933 + 0.53058868 * k
-        PlanetsX = PlanetsX - (0.000837 * T) - (0.000335 * T2)
+        MeanDays = 2415020 + 29 * k
+        MeanFraction = (0.0001178 * T2) - (0.000000155 * T3)
+        MeanFraction = MeanFraction + 0.75933 + 0.53058868 * k
+        MeanFraction = MeanFraction - (0.000837 * T) - (0.000335 * T2)
 
         '-- Compute the mean Sun anomaly and correct it
-        AL = k * 0.08084821133
-        AL = 360 * (AL - Int(AL)) + 359.2242
-        AL = AL - (0.0000333 * T2)
-        AL = AL - (0.00000347 * T3)
+        SunAnomaly = k * 0.08084821133
+        SunAnomaly = 360 * (SunAnomaly - Int(SunAnomaly)) + 359.2242
+        SunAnomaly = SunAnomaly - (0.0000333 * T2)
+        SunAnomaly = SunAnomaly - (0.00000347 * T3)
 
         '-- Compute the mean Moon anomaly
         MPrime = k * 0.07171366128
@@ -661,39 +661,39 @@ Public Class clsEphemeris
         BLat = BLat - (0.0016528 * T2)
         BLat = BLat - (0.00000239 * T3)
 
-        JD = 0 : F = 0 : PlanetsY = 0 : D = 0 : Sun = 0 : Moon = 0
-        Found = False : Index1 = 0
+        JD = 0 : F = 0 : Fraction = 0 : D = 0 : Sun = 0 : Moon = 0
+        Found = False : iCount = 0
 
         '-- Each step moves half a lunar month forward, alternating
         '-- between new moon (even steps) and full moon (odd steps)
         For dStep = 0 To 28
             ' A half-step is 14 + 0.765294 = 14.765294 days, half of a 29.530588-day lunation.
-            JD = PlanetsC + (14 * dStep)
-            PlanetsY = PlanetsX + (0.765294 * dStep)
+            JD = MeanDays + (14 * dStep)
+            Fraction = MeanFraction + (0.765294 * dStep)
             ' D counts lunations, so the anomaly and latitude arguments advance by their
             ' per-lunation amounts.
             D = dStep / 2
-            Sun = Me.DegToRad(AL + (D * 29.10535608))
+            Sun = Me.DegToRad(SunAnomaly + (D * 29.10535608))
             Moon = Me.DegToRad(MPrime + (D * 385.81691806))
             F = Me.DegToRad(BLat + (D * 390.67050646))
 
             '-- Apply the correction terms
-            PlanetsY = PlanetsY - (0.4068 * Math.Sin(Moon))
-            PlanetsY = PlanetsY + ((0.1734 - (0.000393 * T)) * Math.Sin(Sun))
-            PlanetsY = PlanetsY + (0.0161 * Math.Sin(2 * Moon))
-            PlanetsY = PlanetsY + (0.0104 * Math.Sin((2 * F)))
-            PlanetsY = PlanetsY - (0.0074 * Math.Sin((Sun - Moon)))
-            PlanetsY = PlanetsY - (0.0051 * Math.Sin((Sun + Moon)))
-            PlanetsY = PlanetsY + (0.0021 * Math.Sin((2 * Sun)))
-            PlanetsY = PlanetsY + (0.001 * Math.Sin(((2 * F) - Moon)))
+            Fraction = Fraction - (0.4068 * Math.Sin(Moon))
+            Fraction = Fraction + ((0.1734 - (0.000393 * T)) * Math.Sin(Sun))
+            Fraction = Fraction + (0.0161 * Math.Sin(2 * Moon))
+            Fraction = Fraction + (0.0104 * Math.Sin((2 * F)))
+            Fraction = Fraction - (0.0074 * Math.Sin((Sun - Moon)))
+            Fraction = Fraction - (0.0051 * Math.Sin((Sun + Moon)))
+            Fraction = Fraction + (0.0021 * Math.Sin((2 * Sun)))
+            Fraction = Fraction + (0.001 * Math.Sin(((2 * F) - Moon)))
             ' Rounding keeps only the date. JD 2451545 maps to 1 Jan 2000.
-            JD = JD + Math.Round(PlanetsY)
-            dtDate1 = DateAdd(DateInterval.Day, JD - 2451545, #1/1/2000#)
-            If dtDate1.Month = dtDate.Month Then
-                If dtDate1.Year = dtDate.Year Then
-                    audtReturn(Index1).iPhase = IIf(dStep Mod 2 = 0, NewFull.iNew, NewFull.iFull)
-                    audtReturn(Index1).dtDate = dtDate1
-                    Index1 = Index1 + 1
+            JD = JD + Math.Round(Fraction)
+            dtEvent = DateAdd(DateInterval.Day, JD - 2451545, #1/1/2000#)
+            If dtEvent.Month = dtDate.Month Then
+                If dtEvent.Year = dtDate.Year Then
+                    audtReturn(iCount).iPhase = IIf(dStep Mod 2 = 0, NewFull.iNew, NewFull.iFull)
+                    audtReturn(iCount).dtDate = dtEvent
+                    iCount = iCount + 1
                     Found = True
                 End If
             Else
@@ -703,7 +703,7 @@ Public Class clsEphemeris
             End If
         Next
 
-        Return Index1
+        Return iCount
 
     End Function
 
@@ -715,17 +715,17 @@ Public Class clsEphemeris
     Public Function GetMoonPhase(ByVal iDay As Integer) As Integer
 
         Dim dNewMoonDays As Double
-        Dim dMoonIllumination As Double
-        Dim iPercent As Integer
+        Dim dCycleFraction As Double
+        Dim iDegrees As Integer
 
         dNewMoonDays = m_dMoonPhaseRefDays + iDay
         dNewMoonDays = dNewMoonDays / 29.530588853
-        dMoonIllumination = dNewMoonDays - Fix(dNewMoonDays)
+        dCycleFraction = dNewMoonDays - Fix(dNewMoonDays)
 
-        iPercent = CInt(Math.Round(dMoonIllumination * 360, 0))
+        iDegrees = CInt(Math.Round(dCycleFraction * 360, 0))
 
-        If iPercent < 0 Then iPercent = iPercent + 360
-        Return iPercent
+        If iDegrees < 0 Then iDegrees = iDegrees + 360
+        Return iDegrees
     End Function
 
     Property SetMoonPhaseMonthYear() As DateTime
@@ -737,7 +737,7 @@ Public Class clsEphemeris
 
             Dim dYear As Double
             Dim dMonth As Double
-            Dim dTiny As Double
+            Dim dYearDays As Double
 
             ' March is month 0 and February is month 11 of the previous year. Only the year and
             ' month feed the reference, so the day and time of Value are ignored. For January 2000
@@ -745,12 +745,12 @@ Public Class clsEphemeris
             dYear = Value.Year - Int((12 - Value.Month) / 10)
             dMonth = Value.Month + 9
             If (dMonth >= 12) Then dMonth = dMonth - 12
-            dTiny = Int(365.25 * (dYear + 4712))
-            Dim dTiny1 As Double
-            dTiny1 = Int(30.6 * dMonth + 0.5)
-            Dim dTiny2 As Double
-            dTiny2 = Int(Int(dYear / 100 + 49) * 3 / 4) - 38
-            m_dMoonPhaseRefDays = dTiny + dTiny1 - dTiny2 + 59 - 2451550.1
+            dYearDays = Int(365.25 * (dYear + 4712))
+            Dim dMonthDays As Double
+            dMonthDays = Int(30.6 * dMonth + 0.5)
+            Dim dCenturyDays As Double
+            dCenturyDays = Int(Int(dYear / 100 + 49) * 3 / 4) - 38
+            m_dMoonPhaseRefDays = dYearDays + dMonthDays - dCenturyDays + 59 - 2451550.1
 
         End Set
     End Property
