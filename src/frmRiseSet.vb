@@ -49,14 +49,14 @@ Public Class frmRiseSet
 
         ' Index 17 is "0 London" in cboTimeZone. It is used when no zone is saved or the saved
         ' text is not in the list.
-        Const cLocally As Integer = 17
+        Const iDEFAULT_ZONE As Integer = 17
 
         Me.Text = "Sol-Luna"
 
-        Dim registryKey As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\Obvomex\SolLuna")
+        Dim registryKey As RegistryKey = Registry.CurrentUser.CreateSubKey(g_cREGKEY)
 
         ' Lat is stored as signed decimal degrees. For example, -33.5 loads as S, 33, 30.
-        strTmp = registryKey.GetValue("Lat", "0")
+        strTmp = registryKey.GetValue(g_cREG_LAT, "0")
         dValue = CDbl(strTmp)
         ' cboLatNS items are N (0) and S (1).
         cboLatNS.SelectedIndex = IIf(dValue >= 0, 0, 1)
@@ -65,7 +65,7 @@ Public Class frmRiseSet
         txtLatDeg.Text = Fix(dValue).ToString
         txtLatMin.Text = dMins.ToString
 
-        strTmp = registryKey.GetValue("Lon", "0")
+        strTmp = registryKey.GetValue(g_cREG_LON, "0")
         dValue = CDbl(strTmp)
         ' cboLonEW items are W (0) and E (1), so a negative longitude selects W and zero
         ' selects E.
@@ -75,24 +75,24 @@ Public Class frmRiseSet
         txtLonDeg.Text = Fix(dValue).ToString
         txtLonMin.Text = dMins.ToString
 
-        strTmp = registryKey.GetValue("GMT", "True")
-        chkGMT.Checked = IIf(strTmp = "True", True, False)
+        strTmp = registryKey.GetValue(g_cREG_GMT, "True")
+        chkGMT.Checked = (strTmp = "True")
         ' While m_bSuppress is True, this only sets the enabled state of DST and the zone.
         SetGMT()
 
-        strTmp = registryKey.GetValue("DST", "False")
-        chkDST.Checked = IIf(strTmp = "True", True, False)
+        strTmp = registryKey.GetValue(g_cREG_DST, "False")
+        chkDST.Checked = (strTmp = "True")
 
         ' The zone is saved as the full item text. Option Compare Text makes the match
         ' case-insensitive.
-        strTmp = registryKey.GetValue("TimeZone", "")
-        Dim iIndex As Integer = cLocally
+        strTmp = registryKey.GetValue(g_cREG_TZ, "")
+        Dim iIndex As Integer = iDEFAULT_ZONE
         If strTmp <> "" Then
             For iIndex = 0 To cboTimeZone.Items.Count - 1
                 If cboTimeZone.Items.Item(iIndex) = strTmp Then Exit For
             Next iIndex
             ' A loop that finds no match leaves iIndex equal to Count.
-            If iIndex = cboTimeZone.Items.Count Then iIndex = cLocally
+            If iIndex = cboTimeZone.Items.Count Then iIndex = iDEFAULT_ZONE
         End If
         cboTimeZone.SelectedIndex = iIndex
 
@@ -128,7 +128,7 @@ Public Class frmRiseSet
             SetColours(Me)
         End If
 
-        HelpEx.SetHelp("\Windows\SolLunaPPCHelp.htm#SunMoonRiseSet")
+        HelpEx.SetHelp(g_cHELP_FNAME & g_cHELP_RISESET)
 
     End Sub
 
@@ -160,15 +160,15 @@ Public Class frmRiseSet
         If cboLatNS.Text = "S" Then dLatValue = -dLatValue
         If cboLonEW.Text = "W" Then dLonValue = -dLonValue
 
-        Dim registryKey As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\Obvomex\SolLuna")
+        Dim registryKey As RegistryKey = Registry.CurrentUser.CreateSubKey(g_cREGKEY)
 
         With registryKey
-            .SetValue("Lat", dLatValue.ToString)
-            .SetValue("Lon", dLonValue.ToString)
-            .SetValue("GMT", IIf(chkGMT.Checked, "True", "False"))
-            .SetValue("DST", IIf(chkDST.Checked, "True", "False"))
+            .SetValue(g_cREG_LAT, dLatValue.ToString)
+            .SetValue(g_cREG_LON, dLonValue.ToString)
+            .SetValue(g_cREG_GMT, IIf(chkGMT.Checked, "True", "False"))
+            .SetValue(g_cREG_DST, IIf(chkDST.Checked, "True", "False"))
             ' Text, not index, is saved, so Load matches it against the item list.
-            .SetValue("TimeZone", cboTimeZone.Text)
+            .SetValue(g_cREG_TZ, cboTimeZone.Text)
             .Close()
         End With
 
@@ -192,11 +192,11 @@ Public Class frmRiseSet
         e.Graphics.DrawLine(penLine, lblHeading.Left, 126, lblHeading.Left + lblHeading.Width, 126)
         e.Graphics.DrawLine(penLine, lblHeading.Left, 230, lblHeading.Left + lblHeading.Width, 230)
 
-        If g_iColourSelectionIndex <> 0 Then
-            Dim clt As Control
-            For Each clt In Me.Controls
-                If TypeOf (clt) IsNot Label Then
-                    With clt
+        If g_iColourSelectionIndex <> g_iCOLOUR_DEFAULT Then
+            Dim ctl As Control
+            For Each ctl In Me.Controls
+                If TypeOf (ctl) IsNot Label Then
+                    With ctl
                         ' Draws a border one pixel outside each non-label control.
                         e.Graphics.DrawRectangle(penLine, (.Left - 1), (.Top - 1), (.Width + 1), (.Height + 1))
                     End With
@@ -211,13 +211,13 @@ Public Class frmRiseSet
 #Region " menu stuff "
 
     Private Sub mnuCalcs_MoonPhase_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCalcs_MoonPhase.Click
-        modCommon.GoToForm(2)
+        modCommon.GoToForm(g_iFUNC_MOONPHASE)
     End Sub
     Private Sub mnuCalcs_Home_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCalcs_Home.Click
-        modCommon.GoToForm(4)
+        modCommon.GoToForm(g_iFORM_MAIN)
     End Sub
     Private Sub mnuCalcs_About_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCalcs_About.Click
-        modCommon.GoToForm(3)
+        modCommon.GoToForm(g_iFORM_ABOUT)
     End Sub
 
 #End Region
@@ -271,28 +271,28 @@ Public Class frmRiseSet
             ClearResults()
 
             Dim ephem As New clsEphemeris
-            Dim iLast As Integer
+            Dim iSpace As Integer
 
             ephem.DST = chkDST.Checked
             ' The offset is the text before the first space. InStr is 1-based, so "-3.5
             ' Newfoundland Time" gives 5 and Substring(0, 4) gives "-3.5". Text with no space
             ' makes Substring throw, which the Catch reports.
-            iLast = InStr(cboTimeZone.Text, " ")
-            ephem.TimeZone = CDbl(cboTimeZone.Text.Substring(0, iLast - 1))
+            iSpace = InStr(cboTimeZone.Text, " ")
+            ephem.TimeZone = CDbl(cboTimeZone.Text.Substring(0, iSpace - 1))
             ephem.ReturnUTC = chkGMT.Checked
 
             ' Each Err.Raise stops at the first bad field. Its message becomes the MessageBox
             ' text, shown only when m_bSuppress is False.
             If cboLatNS.SelectedIndex = -1 Then Err.Raise(100, , "Lat N/S: " & vbCrLf & "A selection is required.")
-            cMsg = CheckCoordEntry("Lat", "Deg", txtLatDeg.Text)
+            cMsg = CheckCoordEntry(g_cREG_LAT, "Deg", txtLatDeg.Text)
             If cMsg <> "" Then Err.Raise(100, , "Lat Degrees: " & vbCrLf & cMsg)
-            cMsg = CheckCoordEntry("Lat", "Min", txtLatMin.Text)
+            cMsg = CheckCoordEntry(g_cREG_LAT, "Min", txtLatMin.Text)
             If cMsg <> "" Then Err.Raise(100, , "Lat Minutes: " & vbCrLf & cMsg)
 
             If cboLonEW.SelectedIndex = -1 Then Err.Raise(100, , "Origin Lon E/W: " & vbCrLf & "A selection is required.")
-            cMsg = CheckCoordEntry("Lon", "Deg", txtLonDeg.Text)
+            cMsg = CheckCoordEntry(g_cREG_LON, "Deg", txtLonDeg.Text)
             If cMsg <> "" Then Err.Raise(100, , "Lon Degrees: " & vbCrLf & cMsg)
-            cMsg = CheckCoordEntry("Lon", "Min", txtLonMin.Text)
+            cMsg = CheckCoordEntry(g_cREG_LON, "Min", txtLonMin.Text)
             If cMsg <> "" Then Err.Raise(100, , "Lon Minutes: " & vbCrLf & cMsg)
 
             ' Minutes become a decimal fraction, for example 51° 30' = 51.5. South and west
@@ -303,7 +303,7 @@ Public Class frmRiseSet
             If cboLonEW.Text = "W" Then dLon = -dLon
 
             Dim bDayChange As Boolean = False
-            Dim dr As Date
+            Dim dtDay As Date
             ' GetSolarNoon returns local hours that can fall outside 0 to 24 once the zone is
             ' applied. When it does, the noon that lands on the chosen date belongs to the
             ' neighbouring day, so that day is recomputed and then shifted back by 24 hours.
@@ -312,15 +312,15 @@ Public Class frmRiseSet
             Dim dSunNoon As Double = ephem.GetSolarNoon(dLon, ctlDatePicker.Value)
 
             If dSunNoon >= 24 Then
-                dr = DateAdd("d", -1, ctlDatePicker.Value)
+                dtDay = DateAdd("d", -1, ctlDatePicker.Value)
                 bDayChange = True
             ElseIf dSunNoon < 0 Then
-                dr = DateAdd("d", +1, ctlDatePicker.Value)
+                dtDay = DateAdd("d", +1, ctlDatePicker.Value)
                 bDayChange = True
             End If
 
             If bDayChange Then
-                dSunNoon = ephem.GetSolarNoon(dLon, dr)
+                dSunNoon = ephem.GetSolarNoon(dLon, dtDay)
             End If
 
             If dSunNoon >= 24 Then
@@ -332,54 +332,54 @@ Public Class frmRiseSet
             ' The time is shown as HHMM with no separator, for example 12.5 gives "1230".
             lblSunTransit.Text = Format(hm.dHrs, "00") & Format(hm.dMins, "00")
 
-            Dim u As clsEphemeris.RiseSetTimes = ephem.GetRiseSet(clsEphemeris.ReturnType.SunRiseSet, dLat, dLon, ctlDatePicker.Value)
-            Dim dString As DualString = MakeString(clsEphemeris.ReturnType.SunRiseSet, dSunNoon, u)
-            lblSunRise.Text = dString.cRise
-            lblSunSet.Text = dString.cSet
+            Dim udtRiseSet As clsEphemeris.RiseSetTimes = ephem.GetRiseSet(clsEphemeris.ReturnType.SunRiseSet, dLat, dLon, ctlDatePicker.Value)
+            Dim udtDStrg As DualString = MakeString(clsEphemeris.ReturnType.SunRiseSet, dSunNoon, udtRiseSet)
+            lblSunRise.Text = udtDStrg.cRise
+            lblSunSet.Text = udtDStrg.cSet
 
-            u = ephem.GetRiseSet(clsEphemeris.ReturnType.CivilTwilight, dLat, dLon, ctlDatePicker.Value)
-            dString = MakeString(clsEphemeris.ReturnType.CivilTwilight, dSunNoon, u)
-            lblStartCivil.Text = dString.cRise
-            lblEndCivil.Text = dString.cSet
+            udtRiseSet = ephem.GetRiseSet(clsEphemeris.ReturnType.CivilTwilight, dLat, dLon, ctlDatePicker.Value)
+            udtDStrg = MakeString(clsEphemeris.ReturnType.CivilTwilight, dSunNoon, udtRiseSet)
+            lblStartCivil.Text = udtDStrg.cRise
+            lblEndCivil.Text = udtDStrg.cSet
 
-            u = ephem.GetRiseSet(clsEphemeris.ReturnType.NauticalTwilight, dLat, dLon, ctlDatePicker.Value)
-            dString = MakeString(clsEphemeris.ReturnType.NauticalTwilight, dSunNoon, u)
-            lblStartNaut.Text = dString.cRise
-            lblEndNaut.Text = dString.cSet
+            udtRiseSet = ephem.GetRiseSet(clsEphemeris.ReturnType.NauticalTwilight, dLat, dLon, ctlDatePicker.Value)
+            udtDStrg = MakeString(clsEphemeris.ReturnType.NauticalTwilight, dSunNoon, udtRiseSet)
+            lblStartNaut.Text = udtDStrg.cRise
+            lblEndNaut.Text = udtDStrg.cSet
 
-            u = ephem.GetRiseSet(clsEphemeris.ReturnType.AstroTwilight, dLat, dLon, ctlDatePicker.Value)
-            dString = MakeString(clsEphemeris.ReturnType.CivilTwilight, dSunNoon, u)
-            lblStartAstro.Text = dString.cRise
-            lblEndAstro.Text = dString.cSet
+            udtRiseSet = ephem.GetRiseSet(clsEphemeris.ReturnType.AstroTwilight, dLat, dLon, ctlDatePicker.Value)
+            udtDStrg = MakeString(clsEphemeris.ReturnType.CivilTwilight, dSunNoon, udtRiseSet)
+            lblStartAstro.Text = udtDStrg.cRise
+            lblEndAstro.Text = udtDStrg.cSet
 
             Dim bPrevRiseLater As Boolean
-            u = ephem.GetRiseSet(clsEphemeris.ReturnType.MoonRiseSet, dLat, dLon, ctlDatePicker.Value)
+            udtRiseSet = ephem.GetRiseSet(clsEphemeris.ReturnType.MoonRiseSet, dLat, dLon, ctlDatePicker.Value)
             ' The moon uses sentinel times: -3 means down all day and -2 means up all day. Each
             ' status branch tests its own day: dPrevRise for slot 1, dDateRise for slots 2 and
             ' 3, dNextRise for slot 4. Slot 1 shows whichever of the previous day's rise or set
             ' came later, and a -1 on either side picks the other one.
-            If u.dPrevRise = -3 Then
+            If udtRiseSet.dPrevRise = -3 Then
                 lblMoonCaption1.Text = ""
                 lblMoonRiseSet1.Text = "Down"
-            ElseIf u.dPrevRise = -2 Then
+            ElseIf udtRiseSet.dPrevRise = -2 Then
                 lblMoonCaption1.Text = ""
                 lblMoonRiseSet1.Text = "Up"
             Else
-                If u.dPrevRise = -1 Then
+                If udtRiseSet.dPrevRise = -1 Then
                     bPrevRiseLater = False
-                ElseIf u.dPrevSet = -1 Then
+                ElseIf udtRiseSet.dPrevSet = -1 Then
                     bPrevRiseLater = True
-                ElseIf u.dPrevSet < u.dPrevRise Then
+                ElseIf udtRiseSet.dPrevSet < udtRiseSet.dPrevRise Then
                     bPrevRiseLater = True
                 Else
                     bPrevRiseLater = False
                 End If
                 If bPrevRiseLater Then
                     lblMoonCaption1.Text = "Rise"
-                    hm = ParseTime(u.dPrevRise)
+                    hm = ParseTime(udtRiseSet.dPrevRise)
                 Else
                     lblMoonCaption1.Text = "Set"
-                    hm = ParseTime(u.dPrevSet)
+                    hm = ParseTime(udtRiseSet.dPrevSet)
                 End If
                 ' ParseTime(-1) gives an hour of -1, so a missing event shows as "----".
                 ' Past-day and next-day times carry a "-" or "+" suffix.
@@ -388,57 +388,57 @@ Public Class frmRiseSet
 
             ' Slots 2 and 3 show today's events in the order that follows slot 1. After a
             ' previous-day rise, today starts with a set.
-            If u.dDateRise = -3 Then
+            If udtRiseSet.dDateRise = -3 Then
                 lblMoonCaption2.Text = ""
                 lblMoonRiseSet2.Text = "Down"
                 lblMoonCaption3.Text = ""
                 lblMoonRiseSet3.Text = "Down"
-            ElseIf u.dDateRise = -2 Then
+            ElseIf udtRiseSet.dDateRise = -2 Then
                 lblMoonCaption2.Text = ""
                 lblMoonRiseSet2.Text = "Up"
                 lblMoonCaption3.Text = ""
                 lblMoonRiseSet3.Text = "Up"
             ElseIf bPrevRiseLater Then
                 lblMoonCaption2.Text = "Set"
-                hm = ParseTime(u.dDateSet)
+                hm = ParseTime(udtRiseSet.dDateSet)
                 lblMoonRiseSet2.Text = IIf(hm.dHrs >= 0, Format(hm.dHrs, "00") & Format(hm.dMins, "00"), "----")
                 lblMoonCaption3.Text = "Rise"
-                hm = ParseTime(u.dDateRise)
+                hm = ParseTime(udtRiseSet.dDateRise)
                 lblMoonRiseSet3.Text = IIf(hm.dHrs >= 0, Format(hm.dHrs, "00") & Format(hm.dMins, "00"), "----")
             Else
                 lblMoonCaption2.Text = "Rise"
-                hm = ParseTime(u.dDateRise)
+                hm = ParseTime(udtRiseSet.dDateRise)
                 lblMoonRiseSet2.Text = IIf(hm.dHrs >= 0, Format(hm.dHrs, "00") & Format(hm.dMins, "00"), "----")
                 lblMoonCaption3.Text = "Set"
-                hm = ParseTime(u.dDateSet)
+                hm = ParseTime(udtRiseSet.dDateSet)
                 lblMoonRiseSet3.Text = IIf(hm.dHrs >= 0, Format(hm.dHrs, "00") & Format(hm.dMins, "00"), "----")
             End If
 
             Dim bNextRiseLater As Boolean
-            If u.dNextRise = -3 Then
+            If udtRiseSet.dNextRise = -3 Then
                 lblMoonCaption4.Text = ""
                 lblMoonRiseSet4.Text = "Down"
-            ElseIf u.dNextRise = -2 Then
+            ElseIf udtRiseSet.dNextRise = -2 Then
                 lblMoonCaption4.Text = ""
                 lblMoonRiseSet4.Text = "Up"
             Else
                 ' When today's rise is later than today's set, slot 4 shows the next day's
                 ' set, otherwise the next day's rise. A -1 on either side picks the other one.
-                If u.dDateRise = -1 Then
+                If udtRiseSet.dDateRise = -1 Then
                     bNextRiseLater = False
-                ElseIf u.dDateSet = -1 Then
+                ElseIf udtRiseSet.dDateSet = -1 Then
                     bNextRiseLater = True
-                ElseIf u.dDateSet < u.dDateRise Then
+                ElseIf udtRiseSet.dDateSet < udtRiseSet.dDateRise Then
                     bNextRiseLater = True
                 Else
                     bNextRiseLater = False
                 End If
                 If bNextRiseLater Then
                     lblMoonCaption4.Text = "Set"
-                    hm = ParseTime(u.dNextSet)
+                    hm = ParseTime(udtRiseSet.dNextSet)
                 Else
                     lblMoonCaption4.Text = "Rise"
-                    hm = ParseTime(u.dNextRise)
+                    hm = ParseTime(udtRiseSet.dNextRise)
                 End If
                 lblMoonRiseSet4.Text = IIf(hm.dHrs >= 0, Format(hm.dHrs, "00") & Format(hm.dMins, "00") & "+", "----")
             End If
