@@ -77,7 +77,7 @@ Public Class frmMoonPhase
         End If
 
         '---Set Help Context ---
-        HelpEx.SetHelp("\Windows\SolLunaPPCHelp.htm#MoonPhase")
+        HelpEx.SetHelp(g_cHELP_FNAME & g_cHELP_MOONPHASE)
 
     End Sub
 
@@ -85,12 +85,12 @@ Public Class frmMoonPhase
 
 #Region " Draw line under heading "
         Dim clrPen As New Pen(g_clrColourForeGround)
-        e.Graphics.DrawLine(clrPen, lblHeading.Left, CInt(lblHeading.Top + lblHeading.Height), lblHeading.Left + lblHeading.Width, CInt(lblHeading.Top + lblHeading.Height))
+        e.Graphics.DrawLine(clrPen, lblHeading.Left, lblHeading.Top + lblHeading.Height, lblHeading.Left + lblHeading.Width, lblHeading.Top + lblHeading.Height)
 #End Region
 
 #Region " Hilight selection "
         clrPen = New Pen(g_clrColourButton)
-        If (g_iColourSelectionIndex <> 0) Then
+        If (g_iColourSelectionIndex <> g_iCOLOUR_DEFAULT) Then
             Dim iControlIndex As Integer
             For iControlIndex = 1 To 6
                 ' Choose is 1-based and returns Object, so the result is cast to Control. A
@@ -111,7 +111,6 @@ Public Class frmMoonPhase
             ' The seven 33-pixel boxes plus a 1-pixel edge are centred on the form. For example, a
             ' width of 240 gives (240 - 232) / 2 = 4.
             Dim iLeft As Integer = CInt((Me.Width - (33 * 7 + 1)) / 2)
-            Dim lWidth As Integer = Me.Width - iLeft - 1
             Const BOXWIDTH As Integer = (33)
 
             '---Draw calendar headings ---
@@ -161,7 +160,7 @@ Public Class frmMoonPhase
             Dim cImage As String = Nothing
 
             '---Draw calendar ---
-            Dim iAltY As Integer
+            Dim iPhaseAngle As Integer
             ' Six rows of seven cells (42) cover any month, since at most 6 leading days plus 31
             ' days is 37.
             For iCount = 0 To 5
@@ -176,11 +175,11 @@ Public Class frmMoonPhase
                         oEphemeris.SetMoonPhaseMonthYear = dtStart
                         dtLastSetDate = dtStart
                     End If
-                    iAltY = oEphemeris.GetMoonPhase(dtStart.Day)
+                    iPhaseAngle = oEphemeris.GetMoonPhase(dtStart.Day)
                     ' The phase angle is mapped to 12-degree bands centred on the image's number.
                     ' For example, 100 falls in 91-102 and shows m096.gif. m000 covers both ends
                     ' of the circle, 355-360 and 0-6.
-                    Select Case iAltY
+                    Select Case iPhaseAngle
                         Case 0 To 6, 355 To 360
                             cImage = "m000.gif"
                         Case 7 To 18
@@ -578,7 +577,7 @@ Public Class frmMoonPhase
 
     End Sub
 
-    Private Sub mnuCalc_About_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCalcs_About.Click
+    Private Sub mnuCalcs_About_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCalcs_About.Click
 
         GoToForm(g_iFORM_ABOUT)
 
@@ -597,7 +596,7 @@ Public Class frmMoonPhase
     Private Sub CheckYear()
 
         If (m_bYearError = True) Then
-            MessageBox.Show(CStr("Year must be a positive numeric value."), "Sol-Luna", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
+            MessageBox.Show("Year must be a positive numeric value.", "Sol-Luna", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
             ' Only the area below m_iTOP is repainted. Paint skips the calendar while the year is
             ' in error, so the old calendar is erased while the heading and controls stay.
             Dim r As New Rectangle(0, m_iTOP, Me.Width, Me.Height - m_iTOP)
@@ -608,7 +607,7 @@ Public Class frmMoonPhase
             ' range re-arms it.
             If (iYear < 1700) Or (iYear > 2300) Then
                 If (m_bWarningMsgShown = False) Then
-                    MessageBox.Show(CStr("Use dates before 1700 or beyond 2300 with caution."), "Sol-Luna", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
+                    MessageBox.Show("Use dates before 1700 or beyond 2300 with caution.", "Sol-Luna", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                     m_bWarningMsgShown = True
                 End If
             Else
