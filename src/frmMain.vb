@@ -138,7 +138,7 @@ Public Class frmMain
     Private Sub frmMain_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
         ' The help target is set on every activation, so help opens at the main contents whenever
         ' this form regains focus.
-        HelpEx.SetHelp("\Windows\SolLunaPPCHelp.htm#Main_Contents")
+        HelpEx.SetHelp(g_cHELP_FNAME & g_cHELP_MAIN)
     End Sub
 
     ''' <summary>
@@ -187,32 +187,32 @@ Public Class frmMain
 
 #Region " Main Form Menu "
 
-    Private Sub mnuCalc_About_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCalcs_About.Click
-        GoToForm(3)
+    Private Sub mnuCalcs_About_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCalcs_About.Click
+        GoToForm(g_iFORM_ABOUT)
     End Sub
 
     Private Sub mnuCalcs_RiseSet_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCalcs_RiseSet.Click
-        GoToForm(1)
+        GoToForm(g_iFUNC_RISESET)
     End Sub
 
     Private Sub mnuCalcs_MoonPhase_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCalcs_MoonPhase.Click
-        GoToForm(2)
+        GoToForm(g_iFUNC_MOONPHASE)
     End Sub
 
     Private Sub mnuSettings_Color_BW_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettings_Color_BW.Click
-        DoColourMenu(0)
+        DoColourMenu(g_iCOLOUR_DEFAULT)
     End Sub
 
     Private Sub mnuSettings_Color_WB_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettings_Color_WB.Click
-        DoColourMenu(1)
+        DoColourMenu(g_iCOLOUR_WHITEBLACK)
     End Sub
 
     Private Sub mnuSettings_Color_RB_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettings_Color_RB.Click
-        DoColourMenu(2)
+        DoColourMenu(g_iCOLOUR_REDBLACK)
     End Sub
 
     Private Sub mnuSettings_Color_GB_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSettings_Color_GB.Click
-        DoColourMenu(3)
+        DoColourMenu(g_iCOLOUR_GREENBLACK)
     End Sub
 
     Private Sub DoColourMenu(ByVal iColourIndex As Integer)
@@ -225,8 +225,8 @@ Public Class frmMain
 
         'Save color selection
         g_iColourSelectionIndex = iColourIndex
-        Dim RegCol As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\Obvomex\SolLuna")
-        RegCol.SetValue("Colours", g_iColourSelectionIndex.ToString())
+        Dim RegCol As RegistryKey = Registry.CurrentUser.CreateSubKey(g_cREGKEY)
+        RegCol.SetValue(g_cREG_COLOURS, g_iColourSelectionIndex.ToString())
         RegCol.Close()
 
         Call SetColours(Me)
@@ -254,7 +254,7 @@ Public Class frmMain
         If m_bFormLoaded = True Then
 
             'Create Button Bitmap
-            Dim RePic As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(g_cApp_Name & ".SunMoon.gif"))
+            Dim bmpImage As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(g_cApp_Name & ".SunMoon.gif"))
 
             'Set Background colour to Transparent
             Dim iaAttr As New Imaging.ImageAttributes
@@ -264,14 +264,14 @@ Public Class frmMain
             Dim iHeight As Integer = Me.lblCopyright.Top - iTop
             ' The bitmap is centred across the form and vertically between the bottom of lblDesc
             ' and the top of lblCopyright. Here iTop is 27+18=45 and iHeight is 222-45=177.
-            Dim rBitmap As New Rectangle(CInt((Me.Width - RePic.Width) / 2), CInt(iTop + ((iHeight - RePic.Height) / 2)), RePic.Width, RePic.Height)
-            e.Graphics.DrawImage(RePic, rBitmap, 0, 0, RePic.Width, RePic.Height, GraphicsUnit.Pixel, iaAttr)
-            RePic.Dispose()
+            Dim rBitmap As New Rectangle(CInt((Me.Width - bmpImage.Width) / 2), CInt(iTop + ((iHeight - bmpImage.Height) / 2)), bmpImage.Width, bmpImage.Height)
+            e.Graphics.DrawImage(bmpImage, rBitmap, 0, 0, bmpImage.Width, bmpImage.Height, GraphicsUnit.Pixel, iaAttr)
+            bmpImage.Dispose()
             iaAttr.Dispose()
         End If
 
         ' The frame around the product key box is drawn only for the non-default colour schemes.
-        If g_iColourSelectionIndex <> 0 Then
+        If g_iColourSelectionIndex <> g_iCOLOUR_DEFAULT Then
             'Draw Product Key text box
             With txtProdKey
                 If .Visible = True Then
@@ -291,12 +291,12 @@ Public Class frmMain
         HelpEx.Exit()
     End Sub
 
-    Private Sub txtActivate_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtProdKey.GotFocus
+    Private Sub txtProdKey_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtProdKey.GotFocus
         'Show Keyboard
         inpSIP.Enabled = True
     End Sub
 
-    Private Sub txtActivate_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtProdKey.LostFocus
+    Private Sub txtProdKey_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtProdKey.LostFocus
         'Hide Keyboard
         inpSIP.Enabled = False
     End Sub
