@@ -26,9 +26,8 @@ Public Class frmAbout
     ''' saved for the current user, and falls back to "(Not registered)" when there is none.
     ''' </summary>
     Private Sub About_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim tmp As String
-        Dim err As clsPKCheck
-        Dim cd As RegistryKey    'Current Registry Key for current user
+        Dim oPKCheck As clsPKCheck
+        Dim oRegKey As RegistryKey    'Current Registry Key for current user
         Dim cProductKey As String, cSerialNumber As String
 
         'Show the app name
@@ -58,16 +57,16 @@ Public Class frmAbout
         cSerialNumber = "(Not registered)"
         ' Opened read-only. If the key is missing the result is Nothing, and the "(Not
         ' registered)" text stays.
-        cd = Registry.CurrentUser.OpenSubKey("Software\Obvomex\SolLuna", False)
-        If Not cd Is Nothing Then
-            cProductKey = CStr(cd.GetValue("PRK", ""))
-            cd.Close()
+        oRegKey = Registry.CurrentUser.OpenSubKey("Software\Obvomex\SolLuna", False)
+        If Not oRegKey Is Nothing Then
+            cProductKey = CStr(oRegKey.GetValue("PRK", ""))
+            oRegKey.Close()
             If cProductKey <> "" Then
-                err = New clsPKCheck
+                oPKCheck = New clsPKCheck
                 ' The key's validity is not checked here, so any stored 24-character key yields a
                 ' serial. A key of any other length shows "(Unknown)".
-                cSerialNumber = err.GetSerialNumber(1522, cProductKey)        'The "1522" code should match the PPC code in Form1.vb
-                err = Nothing
+                cSerialNumber = oPKCheck.GetSerialNumber(1522, cProductKey)        'The "1522" code should match the PPC code in frmMain.vb
+                oPKCheck = Nothing
             End If
         End If
         lblSerialNum.Text = "Serial Num: " & cSerialNumber
@@ -75,7 +74,7 @@ Public Class frmAbout
         System.Windows.Forms.Cursor.Current = Cursors.Default
 
         'Set the help file name (this will only be visible if press-and-hold at point other than on a menu item)
-        SetHelp("\Windows\SolLunaPPCHelp.htm#Main_Contents")
+        SetHelp(g_cHELP_FNAME & g_cHELP_MAIN)
 
     End Sub
 

@@ -50,7 +50,7 @@ Namespace DateTimePickerControl
     ''' </summary>
     Property Value() As Date
         Get
-            Return CDate(m_dayPicker.Value)
+            Return m_dayPicker.Value
         End Get
         Set(ByVal Value As Date)
             m_dayPicker.Value = Value
