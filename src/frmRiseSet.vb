@@ -348,7 +348,7 @@ Public Class frmRiseSet
             lblEndNaut.Text = udtDStrg.cSet
 
             udtRiseSet = ephem.GetRiseSet(clsEphemeris.ReturnType.AstroTwilight, dLat, dLon, ctlDatePicker.Value)
-            udtDStrg = MakeString(clsEphemeris.ReturnType.CivilTwilight, dSunNoon, udtRiseSet)
+            udtDStrg = MakeString(clsEphemeris.ReturnType.AstroTwilight, dSunNoon, udtRiseSet)
             lblStartAstro.Text = udtDStrg.cRise
             lblEndAstro.Text = udtDStrg.cSet
 
